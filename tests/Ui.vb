@@ -1,0 +1,73 @@
+''' <summary>
+''' Test helpers: each test runs its forms on its own STA thread, in a new current folder, since
+''' Form1 reads and writes cardamom.ini and NodeTran.txt by relative path.
+''' </summary>
+Module Ui
+
+    Function NewFolder() As String
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "cardamom-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        Return folder
+    End Function
+
+    ''' <summary>Runs body on an STA thread with folder as the current folder, and rethrows its failure.</summary>
+    Sub RunIn(folder As String, body As Action)
+        Dim failure As Exception = Nothing
+        Dim thread As New Threading.Thread(
+            Sub()
+                Dim before As String = Environment.CurrentDirectory
+                Environment.CurrentDirectory = folder
+                Try
+                    body()
+                Catch ex As Exception
+                    failure = ex
+                Finally
+                    Environment.CurrentDirectory = before
+                End Try
+            End Sub)
+        thread.SetApartmentState(Threading.ApartmentState.STA)
+        thread.Start()
+        thread.Join()
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+    End Sub
+
+    Private answerFailure As Exception
+
+    ''' <summary>
+    ''' Answers the next modal dialog from a WinForms Timer, as a user would while it is open. A
+    ''' failing answer closes the dialog, and Answered rethrows it.
+    ''' </summary>
+    Sub WhenDialogOpens(answer As Action(Of Form))
+        answerFailure = Nothing
+        Dim timer As New Timer() With {.Interval = 100}
+        AddHandler timer.Tick,
+            Sub()
+                Dim dialog As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Modal)
+                If dialog Is Nothing Then Return
+                timer.Stop()
+                timer.Dispose()
+                Try
+                    answer(dialog)
+                Catch ex As Exception
+                    answerFailure = ex
+                    dialog.Close()
+                End Try
+            End Sub
+        timer.Start()
+    End Sub
+
+    Sub Answered()
+        If answerFailure IsNot Nothing Then Throw New Exception(answerFailure.Message, answerFailure)
+    End Sub
+
+    Function Find(Of T As Control)(parent As Control, Optional match As Func(Of T, Boolean) = Nothing) As T
+        For Each child As Control In parent.Controls
+            Dim found As T = TryCast(child, T)
+            If found IsNot Nothing AndAlso (match Is Nothing OrElse match(found)) Then Return found
+            found = Find(child, match)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
+End Module
