@@ -7,6 +7,8 @@ Public Class FolderSelect
 
 	Private driveLetters As String = "ABCDEFGHIJKLMNOPQRSTUVWXYZ"
 	Private folder As System.IO.DirectoryInfo
+	' The node chosen last; TreeView1.SelectedNode reads Nothing under Mono once the dialog has closed.
+	Private selectedNode As TreeNode
 	Private SelectedNodeAlreadyExpanded As Boolean
 	Private SelectedNodeAlreadyCollapsed As Boolean
 #End Region
@@ -132,6 +134,7 @@ Public Class FolderSelect
 		getSubDirs(e.Node)
 		TextBox1.Text = fixPath(e.Node)
 		folder = New IO.DirectoryInfo(e.Node.FullPath)
+		selectedNode = e.Node
 
 		' Image 0 is closed and 1 is open; 2 and 3 are their selected forms.
 		If e.Node.IsExpanded Then
@@ -302,7 +305,7 @@ Public Class FolderSelect
 				Dim returnval As String
 				Dim pos As Integer
 
-				returnval = fixPath(TreeView1.SelectedNode)
+				returnval = fixPath(selectedNode)
 				pos = returnval.LastIndexOf("\")
 				' For a drive root "C:\", the last backslash is at index 2, so this returns "".
 				Return returnval.Substring(pos + 1)
@@ -315,8 +318,8 @@ Public Class FolderSelect
 	Public ReadOnly Property fullPath() As String
 		Get
 			If Not IsNothing(folder) AndAlso folder.Exists AndAlso _
-				 Not IsNothing(TreeView1.SelectedNode) Then
-				Return fixPath(TreeView1.SelectedNode)
+				 Not IsNothing(selectedNode) Then
+				Return fixPath(selectedNode)
 			Else
 				Return Nothing
 			End If

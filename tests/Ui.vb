@@ -10,6 +10,16 @@ Module Ui
         Return folder
     End Function
 
+    ''' <summary>A new folder holding the stand-in Windows drive C:\ from stubs/windows-drive.sh.</summary>
+    Function NewFolderWithDrive() As String
+        Dim folder As String = NewFolder()
+        Dim script As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "windows-drive.sh")
+        Using stub As Diagnostics.Process = Diagnostics.Process.Start("bash", """" & script & """ """ & folder & """")
+            stub.WaitForExit()
+        End Using
+        Return folder
+    End Function
+
     ''' <summary>Runs body on an STA thread with folder as the current folder, and rethrows its failure.</summary>
     Sub RunIn(folder As String, body As Action)
         Dim failure As Exception = Nothing
