@@ -348,7 +348,7 @@ Public Class Form1
 
         If getPtr < byteCount Then
             ' read the string until a <cr><lf> is found, or an isoloated <cf> or <lf> is located
-            While byteArray(getPtr) <> 10 And byteArray(getPtr) <> 13 And getPtr <= byteCount
+            While byteArray(getPtr) <> 10 And byteArray(getPtr) <> 13 And getPtr < byteCount
                 outString = outString & ChrW(byteArray(getPtr))
                 getPtr = getPtr + 1
             End While

@@ -9,6 +9,7 @@ Public Class ProcessTests
         "C1             CAPACITOR                  4.7" & ChrW(&HE6) & "F",
         "Q1             NPN                        2N2222",
         "X3             OPAMP                      OPAMP1",
+        "X4             OPAMP                      OPAMP1",
         "--- NAME ---   --- CONNECTIONS ---",
         "VCC            R1-1 X3-7",
         "OUT            R1-2 C1-1",
@@ -49,6 +50,7 @@ Public Class ProcessTests
                 End Using
                 Dim written As String() = File.ReadAllLines(Path.Combine(folder, "amp.cir")).Select(Function(l) l.TrimEnd()).Where(Function(l) l <> "").ToArray()
                 Assert.Equal("Title: Simulation of " & Path.Combine(folder, "amp.sch"), written(0))
+                ' X3 and X4 share one .INCLUDE.
                 Assert.Equal({
                     ".INCLUDE C:\Include\OPAMP1.TXT",
                     ".INCLUDE C:\Models\2N2222.TXT",
@@ -59,6 +61,7 @@ Public Class ProcessTests
                     "C1  2 0 4.7uF",
                     "Q1  2 3 0 2N2222",
                     "X3  3 2 1 OPAMP1",
+                    "X4  OPAMP1",
                     ".END",
                     ".control",
                     "tran 1n 1u",
@@ -78,6 +81,16 @@ Public Class ProcessTests
                     "OUT " & Path.Combine(folder, "amp.cir"),
                     "MOD C:\Models",
                     "SCK C:\Include"}, File.ReadAllLines("cardamom.ini"))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ProcessReadsALastLineWithoutALineBreak()
+        Dim folder As String = NewFolder()
+        RunIn(folder,
+            Sub()
+                Run(folder, Netlist.TrimEnd()).Dispose()
+                Assert.Equal("IN" & Space(13) & "     ---->     3", File.ReadAllLines("NodeTran.txt").Last())
             End Sub)
     End Sub
 
