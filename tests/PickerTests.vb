@@ -17,6 +17,9 @@ Public Class PickerTests
         Dim folder As String = NewFolder()
         File.WriteAllText(Path.Combine(folder, "amp.net"), "")
         File.WriteAllText(Path.Combine(folder, "amp.sch"), "")
+        ' Mono's dialog opens in the folder it last used, or else on the Desktop, and refuses a choice
+        ' while that folder is missing; the test's own folder stands in for the Desktop.
+        Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", folder)
         RunIn(folder,
             Sub()
                 Using form As New Form1()

@@ -20,15 +20,16 @@ Public Class ProcessTests
 
     Private Shared ReadOnly Schematic As String() = {
         "note .ADDP R1 TC=0.01",
+        ".ADDP R9 TC=1",
         ".CONTROL 2 plot v(OUT,IN)",
         ".CONTROL 1 tran 1n 1u",
         ".OPTIONS RELTOL=1e-4",
         ".PARAM gain=10",
         ".INCLUDE extra.lib"}
 
-    Private Shared Function Run(folder As String, netlistText As String) As Form1
+    Private Shared Function Run(folder As String, netlistText As String, Optional schematicLines As String() = Nothing) As Form1
         File.WriteAllText(Path.Combine(folder, "amp.net"), netlistText, Encoding.GetEncoding(28591))
-        File.WriteAllLines(Path.Combine(folder, "amp.sch"), Schematic)
+        File.WriteAllLines(Path.Combine(folder, "amp.sch"), If(schematicLines, Schematic))
         Dim form As New Form1()
         form.Show()
         form.NetlistInSelectButton.Text = Path.Combine(folder, "amp.net")
@@ -91,6 +92,25 @@ Public Class ProcessTests
             Sub()
                 Run(folder, Netlist.TrimEnd()).Dispose()
                 Assert.Equal("IN" & Space(13) & "     ---->     3", File.ReadAllLines("NodeTran.txt").Last())
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ControlWithoutOrdinalIsReportedAndLeftOut()
+        Dim folder As String = NewFolder()
+        RunIn(folder,
+            Sub()
+                Dim warned As Boolean = False
+                WhenDialogOpens(
+                    Sub(dialog)
+                        warned = True
+                        CType(dialog.AcceptButton, Button).PerformClick()
+                    End Sub)
+                Run(folder, Netlist, {".CONTROL one print v(OUT)", ".CONTROL 1 tran 1n 1u"}).Dispose()
+                Answered()
+                Assert.True(warned)
+                Dim written As String() = File.ReadAllLines(Path.Combine(folder, "amp.cir"))
+                Assert.Equal({".control", "", "tran 1n 1u", ".endc"}, written.SkipWhile(Function(l) l <> ".control"))
             End Sub)
     End Sub
 
