@@ -1,7 +1,10 @@
 ''' <summary>
 ''' Test helpers: each test runs its forms on its own STA thread, in a new current folder, since
-''' Form1 reads and writes cardamom.ini and NodeTran.txt by relative path.
+''' Form1 reads and writes cardamom.ini and NodeTran.txt by relative path. The current folder is
+''' shared by the whole process, so the tests run one at a time.
 ''' </summary>
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Module Ui
 
     Function NewFolder() As String
@@ -70,10 +73,10 @@ Module Ui
         If answerFailure IsNot Nothing Then Throw New Exception(answerFailure.Message, answerFailure)
     End Sub
 
-    Function Find(Of T As Control)(parent As Control, Optional match As Func(Of T, Boolean) = Nothing) As T
+    Function Find(Of T As Control)(parent As Control, match As Func(Of T, Boolean)) As T
         For Each child As Control In parent.Controls
             Dim found As T = TryCast(child, T)
-            If found IsNot Nothing AndAlso (match Is Nothing OrElse match(found)) Then Return found
+            If found IsNot Nothing AndAlso match(found) Then Return found
             found = Find(child, match)
             If found IsNot Nothing Then Return found
         Next
