@@ -84,8 +84,13 @@ Public Class FolderSelect
 					parentInfo = New System.IO.DirectoryInfo(current.FullPath)
 					Try
 						For Each info In parentInfo.GetDirectories
-							Dim child As New TreeNode(info.Name)
-							current.Nodes.Add(child)
+							' Filled ahead of expanding, so hidden and system folders are left out here as above.
+							bIsHiddenDirectory = (GetAttr(info.FullName) And FileAttribute.Hidden) = FileAttribute.Hidden
+							bIsSystemDirectory = (GetAttr(info.FullName) And FileAttribute.System) = FileAttribute.System
+							If Not (bIsHiddenDirectory Or bIsSystemDirectory) Or (bIsHiddenDirectory And bShowHiddenDirectory) Or (bIsSystemDirectory And bShowSystemDirectory) Then
+								Dim child As New TreeNode(info.Name)
+								current.Nodes.Add(child)
+							End If
 						Next
 					Catch
 					End Try
@@ -293,6 +298,16 @@ Public Class FolderSelect
 
 				SelectedNodeAlreadyExpanded = False
 		End Select
+	End Sub
+
+	Private Sub FolderSelect_KeyUp(ByVal sender As Object, _
+	  ByVal e As System.Windows.Forms.KeyEventArgs) _
+	  Handles MyBase.KeyUp
+
+		' The flags guard only the key press that set them, so a later click or arrow key can
+		' expand or collapse the node again.
+		SelectedNodeAlreadyExpanded = False
+		SelectedNodeAlreadyCollapsed = False
 	End Sub
 
 #End Region

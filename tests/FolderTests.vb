@@ -44,6 +44,7 @@ Public Class FolderTests
     Public Sub HiddenFolderIsListedOnlyWithShowHiddenDirectory()
         Dim folder As String = NewFolderWithDrive()
         Directory.CreateDirectory(Path.Combine(folder, "C:", ".cache"))
+        Directory.CreateDirectory(Path.Combine(folder, "C:", "Models", ".old"))
         RunIn(folder,
             Sub()
                 For Each showHidden As Boolean In {False, True}
@@ -52,8 +53,33 @@ Public Class FolderTests
                         Dim listed As String() = picker.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode)().Select(Function(node) node.Text).ToArray()
                         Assert.Contains("Models", listed)
                         Assert.Equal(showHidden, listed.Contains(".cache"))
+                        ' One level further down, where the tree is filled ahead of expanding.
+                        Dim models As TreeNode = picker.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode)().Single(Function(node) node.Text = "Models")
+                        models.Expand()
+                        Assert.Equal(showHidden, models.Nodes.Cast(Of TreeNode)().Any(Function(node) node.Text = ".old"))
                     End Using
                 Next
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub KeypadKeysLeaveTheNodeFreeToExpandAndCollapse()
+        Dim folder As String = NewFolderWithDrive()
+        Directory.CreateDirectory(Path.Combine(folder, "C:", "Models", "Bjt"))
+        RunIn(folder,
+            Sub()
+                Using picker As New FolderSelect()
+                    picker.Show()
+                    Dim models As TreeNode = picker.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode)().Single(Function(node) node.Text = "Models")
+                    picker.TreeView1.SelectedNode = models
+                    ' Minus on the collapsed node, then a click on its plus box; plus, then its minus box.
+                    PressKey(picker, "KP_Subtract")
+                    models.Expand()
+                    Assert.True(models.IsExpanded)
+                    PressKey(picker, "KP_Add")
+                    models.Collapse()
+                    Assert.False(models.IsExpanded)
+                End Using
             End Sub)
     End Sub
 

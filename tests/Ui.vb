@@ -73,6 +73,17 @@ Module Ui
         If answerFailure IsNot Nothing Then Throw New Exception(answerFailure.Message, answerFailure)
     End Sub
 
+    ''' <summary>Presses a key on the X display (xdotool) in form, and lets the form handle it.</summary>
+    Sub PressKey(form As Form, key As String)
+        Using xdotool As Diagnostics.Process = Diagnostics.Process.Start("xdotool", "windowfocus --sync " & form.Handle.ToInt64() & " key " & key)
+            xdotool.WaitForExit()
+        End Using
+        For i As Integer = 1 To 10
+            Threading.Thread.Sleep(20)
+            Application.DoEvents()
+        Next
+    End Sub
+
     Function Find(Of T As Control)(parent As Control, match As Func(Of T, Boolean)) As T
         For Each child As Control In parent.Controls
             Dim found As T = TryCast(child, T)
