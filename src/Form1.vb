@@ -294,6 +294,12 @@ Public Class Form1
     Private Sub ByteReadCircad(ByRef byteArray() As Byte, ByRef byteCount As Integer)
 
         'We have a opened netlist file
+        ' A netlist that is not chosen or no longer exists leaves byteCount at 0, so nothing is
+        ' processed.
+        If Not File.Exists(NetlistInSelectButton.Text) Then
+            MessagesRichTextBox.Text = MessagesRichTextBox.Text & "Circad Netlist not found: " & NetlistInSelectButton.Text & vbCrLf
+            Exit Sub
+        End If
         Dim fs As FileStream = New FileStream(NetlistInSelectButton.Text, FileMode.Open)
         'This BR reads in the byteStream
         Dim br As BinaryReader = New BinaryReader(fs)
@@ -430,7 +436,7 @@ Public Class Form1
             ' Chr(12) is a form feed, so page-break lines are skipped.
             If currentLine <> "" And currentLine <> Chr(12) Then
                 'CDROM - page flag trap -- don't know when else to look for this
-                subString = currentLine.Substring(0, 15)
+                subString = currentLine.PadRight(15).Substring(0, 15)
                 subString = subString.TrimEnd(" ")
                 ' Page headers and the "--- NAME ---" line are not components. "--- NAME ---" also
                 ' ends this loop.
@@ -553,6 +559,8 @@ Public Class Form1
                         'the absence of "CONNECTIONS" after the netnode is just Circad's natural tendency
                         If currentLine.Length >= 15 Then
                             subString = currentLine.Substring(0, 15)
+                        Else
+                            subString = currentLine
                         End If
                         subString = subString.TrimEnd(" ")
                         If subString <> "END OF FILE" And subString <> "GND" Then
@@ -602,7 +610,7 @@ gotoUnravel:
                         connectionString = subString.Substring(0, ptr)
                         'obtain spiceComponent index number for refdes from the found connection string
                         unravelPtr = 0
-                        While spiceComponent(unravelPtr).refDes <> connectionString
+                        While unravelPtr <= totalElements AndAlso spiceComponent(unravelPtr).refDes <> connectionString
                             unravelPtr = unravelPtr + 1
                         End While
 
@@ -610,9 +618,10 @@ gotoUnravel:
                         connectionString = subString.Substring(ptr + 1, subString.Length - ptr - 1)
 
                         ' Letter pins become SPICE node positions. C, B, E become 1, 2, 3
-                        ' (collector, base, emitter order), and A, K become 1, 2 (anode, cathode).
-                        ' Numeric pins pass through unchanged, and any other letter makes CInt
-                        ' throw.
+                        ' (collector, base, emitter order), D, G, S become 1, 2, 3 (drain, gate,
+                        ' source), and A, K become 1, 2 (anode, cathode). Numeric pins pass through
+                        ' unchanged. A pin of any other letter, or of a refdes not in the component
+                        ' section, is not connected.
                         Select Case connectionString
                             Case "E"
                                 connectionString = "3"
@@ -624,12 +633,20 @@ gotoUnravel:
                                 connectionString = "1"
                             Case "K"
                                 connectionString = "2"
+                            Case "D"
+                                connectionString = "1"
+                            Case "G"
+                                connectionString = "2"
+                            Case "S"
+                                connectionString = "3"
                         End Select
-                        junk = CInt(connectionString)
+                        If unravelPtr <= totalElements AndAlso IsNumeric(connectionString) Then
+                            junk = CInt(connectionString)
 
-                        'Connect net "netNode to spiceElement(unravelPtr)"
-                        spiceComponent(unravelPtr).nodes(junk) = netNode
-                        MessagesRichTextBox.Text = MessagesRichTextBox.Text & "spiceComponent(" & unravelPtr & ") Pin #" & junk & " to Net#" & CStr(netNode) & vbCrLf
+                            'Connect net "netNode to spiceElement(unravelPtr)"
+                            spiceComponent(unravelPtr).nodes(junk) = netNode
+                            MessagesRichTextBox.Text = MessagesRichTextBox.Text & "spiceComponent(" & unravelPtr & ") Pin #" & junk & " to Net#" & CStr(netNode) & vbCrLf
+                        End If
                     End If
 unravelGoto:
                     'Keep unravelling while connections remain on the current line
@@ -659,6 +676,11 @@ unravelGoto:
         Dim controlIndex As Integer
         Dim ptr As Integer
 
+        ' Without a schematic the netlist is written without its directives.
+        If Not File.Exists(SelectSchematicButton.Text) Then
+            MessagesRichTextBox.Text = MessagesRichTextBox.Text & "Schematic File not found: " & SelectSchematicButton.Text & vbCrLf
+            Exit Sub
+        End If
         Dim sr As StreamReader = File.OpenText(SelectSchematicButton.Text)
 
         MessagesRichTextBox.Text = MessagesRichTextBox.Text & "Begin Reading Schematic File" & vbCrLf

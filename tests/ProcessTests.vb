@@ -86,12 +86,46 @@ Public Class ProcessTests
     End Sub
 
     <Fact>
-    Public Sub ProcessReadsALastLineWithoutALineBreak()
+    Public Sub ProcessReadsShortLinesFetPinsUnknownPinsAndALastLineWithoutBreak()
+        Dim folder As String = NewFolder()
+        Dim netlist As String = String.Join(vbCrLf, {
+            "--- PARAMETERS ---",
+            "R1             RESISTOR                   10K",
+            "L1",
+            "J1             NJF                        2N3819",
+            "--- NAME ---   --- CONNECTIONS ---",
+            "VCC            R1-1 J1-D",
+            "IN",
+            "               J1-G L1-1 R9-1",
+            "GND            J1-S L1-2 R1-2 J1-X",
+            "END OF FILE"})
+        RunIn(folder,
+            Sub()
+                Run(folder, netlist, {}).Dispose()
+                Dim written As String() = File.ReadAllLines(Path.Combine(folder, "amp.cir")).Select(Function(l) l.TrimEnd()).ToArray()
+                Assert.Equal({"R1  1 0 10K", "L1  2 0", "J1  1 2 0 2N3819", ".END"}, written.SkipWhile(Function(l) Not l.StartsWith("R1")).Take(4))
+                Assert.Equal("IN" & Space(13) & "     ---->     2", File.ReadAllLines("NodeTran.txt").Last())
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ProcessReportsAMissingSchematicOrNetlist()
         Dim folder As String = NewFolder()
         RunIn(folder,
             Sub()
-                Run(folder, Netlist.TrimEnd()).Dispose()
-                Assert.Equal("IN" & Space(13) & "     ---->     3", File.ReadAllLines("NodeTran.txt").Last())
+                Using form As Form1 = Run(folder, Netlist)
+                    File.Delete(Path.Combine(folder, "amp.sch"))
+                    form.ProcessButton.PerformClick()
+                    Assert.Contains("Schematic File not found", form.MessagesRichTextBox.Text)
+                    Dim written As String = File.ReadAllText(Path.Combine(folder, "amp.cir"))
+                    Assert.Contains("R1  1 2 10K", written)
+                    Assert.DoesNotContain("TC=0.01", written)
+                    File.Delete(Path.Combine(folder, "amp.net"))
+                    File.Delete(Path.Combine(folder, "amp.cir"))
+                    form.ProcessButton.PerformClick()
+                    Assert.Contains("Circad Netlist not found", form.MessagesRichTextBox.Text)
+                    Assert.False(File.Exists(Path.Combine(folder, "amp.cir")))
+                End Using
             End Sub)
     End Sub
 
