@@ -932,10 +932,11 @@ unravelGoto:
                             x = x + 1
                         Loop
                         'If we found the translated string, then replace v(nodename) with v(nodecode)
+                        ' A name that is not a net, or a number, is kept as it is.
                         If nodeTrans(x) = filterString Then
                             filterString = CStr(x)
-                            outString = outString & filterString & filterChar
                         End If
+                        outString = outString & filterString & filterChar
                     End If
                 Loop Until commaPtr < 0 And parenPtr < 0
             Else
@@ -1138,10 +1139,9 @@ unravelGoto:
 
         inString = ".control" & vbCrLf
         outFile.WriteLine(inString)
-        ' endCount is never reset, so output stops at the third empty slot overall, not the third
-        ' in a row. With ordinals 1, 2, 3 and 6: slot 0 is empty (1), slots 1 to 3 are written,
-        ' and slots 4 and 5 are empty (3). Slot 6 is never written.
-        While endCount < 3
+        ' Every slot is visited, so ordinals may leave gaps and the "ERROR !!!!" marker in slot 127
+        ' is written too; endCount counts the empty slots.
+        While x <= UBound(controlArray)
             If controlArray(x) <> "" Then
                 controlArray(x) = controlArray(x).TrimStart(" ")
             End If

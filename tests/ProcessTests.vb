@@ -130,7 +130,7 @@ Public Class ProcessTests
     End Sub
 
     <Fact>
-    Public Sub ControlWithoutOrdinalIsReportedAndLeftOut()
+    Public Sub ControlWithoutOrdinalIsReportedAndMarked()
         Dim folder As String = NewFolder()
         RunIn(folder,
             Sub()
@@ -140,11 +140,12 @@ Public Class ProcessTests
                         warned = True
                         CType(dialog.AcceptButton, Button).PerformClick()
                     End Sub)
-                Run(folder, Netlist, {".CONTROL one print v(OUT)", ".CONTROL 1 tran 1n 1u"}).Dispose()
+                Run(folder, Netlist, {".CONTROL one print v(OUT)", ".CONTROL 1 tran 1n 1u", ".CONTROL 6 plot v(VCC) v(NOPE,OUT) v(2)"}).Dispose()
                 Answered()
                 Assert.True(warned)
+                ' Ordinals may leave gaps; the marker sits in the last slot.
                 Dim written As String() = File.ReadAllLines(Path.Combine(folder, "amp.cir"))
-                Assert.Equal({".control", "", "tran 1n 1u", ".endc"}, written.SkipWhile(Function(l) l <> ".control"))
+                Assert.Equal({".control", "", "tran 1n 1u", "plot v(1) v(NOPE,2) v(2)", "ERROR !!!!", ".endc"}, written.SkipWhile(Function(l) l <> ".control"))
             End Sub)
     End Sub
 
