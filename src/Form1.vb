@@ -1132,7 +1132,6 @@ unravelGoto:
     Private Sub WriteControlBlock(ByVal controlArray() As String)
         Dim inString As String
         Dim x As Integer = 0
-        Dim endCount As Integer = 0
         Dim outFile As StreamWriter
 
         outFile = File.AppendText(OutFileButton.Text)
@@ -1140,7 +1139,7 @@ unravelGoto:
         inString = ".control" & vbCrLf
         outFile.WriteLine(inString)
         ' Every slot is visited, so ordinals may leave gaps and the "ERROR !!!!" marker in slot 127
-        ' is written too; endCount counts the empty slots.
+        ' is written too.
         While x <= UBound(controlArray)
             If controlArray(x) <> "" Then
                 controlArray(x) = controlArray(x).TrimStart(" ")
@@ -1148,8 +1147,6 @@ unravelGoto:
             If controlArray(x) <> "" Then
                 inString = controlArray(x)
                 outFile.WriteLine(inString)
-            Else
-                endCount = endCount + 1
             End If
             x = x + 1
         End While
