@@ -394,7 +394,6 @@ Public Class Form1
         Dim netNode As Integer = 0
         Dim pin As Integer = 0
         Dim substring2 As String
-        Dim junk As Integer
 
         'cardamom can process a maximum of 512 nodes
         'If more that this number of nodes are extracted from the Circad netlist
@@ -641,11 +640,11 @@ gotoUnravel:
                                 connectionString = "3"
                         End Select
                         If unravelPtr <= totalElements AndAlso IsNumeric(connectionString) Then
-                            junk = CInt(connectionString)
+                            pin = CInt(connectionString)
 
                             'Connect net "netNode to spiceElement(unravelPtr)"
-                            spiceComponent(unravelPtr).nodes(junk) = netNode
-                            MessagesRichTextBox.Text = MessagesRichTextBox.Text & "spiceComponent(" & unravelPtr & ") Pin #" & junk & " to Net#" & CStr(netNode) & vbCrLf
+                            spiceComponent(unravelPtr).nodes(pin) = netNode
+                            MessagesRichTextBox.Text = MessagesRichTextBox.Text & "spiceComponent(" & unravelPtr & ") Pin #" & pin & " to Net#" & CStr(netNode) & vbCrLf
                         End If
                     End If
 unravelGoto:
