@@ -283,7 +283,7 @@ Public Class Form1
             WriteIncludes(spiceComponent, totalElements, literalString)
             WriteNetlist(spiceComponent, totalElements)
             WriteControlBlock(controlArray)
-            WriteNoteTranslationFile(nodeTrans)
+            WriteNodeTranslationFile(nodeTrans)
             SaveButtonStatus()
         End If
 
@@ -1160,7 +1160,7 @@ unravelGoto:
 
     End Sub
 
-    Private Sub WriteNoteTranslationFile(ByVal nodeTrans() As String)
+    Private Sub WriteNodeTranslationFile(ByVal nodeTrans() As String)
 
         Dim inString As String
         Dim x As Integer
