@@ -579,15 +579,15 @@ Public Class Form1
                         netNode = 0
                         MessagesRichTextBox.Text = MessagesRichTextBox.Text & "GND node found" & vbCrLf
                     End If
-                    ' Enters the connection loop through its test at unravelGoto, so one token is
+                    ' Enters the connection loop through its test at unravelTest, so one token is
                     ' taken per pass while currentLine is not empty.
-                    GoTo unravelGoto
+                    GoTo unravelTest
 
 ' Each pass removes the previous token and the spaces after it, then takes the next
 ' space-delimited token. The first token removed is the net name, and after that it is the last
 ' connection. For example, "VCC            R1-1 C1-2" gives "R1-1", then "C1-2", and then
 ' currentLine is empty.
-gotoUnravel:
+unravelNext:
                     ' currentLine will now read the following connections at the end of the the current line or on succeeding lines
                     ' get first component listed and map it to the current netnode, get it's refdes
                     ' get second component listed and map it to the current netnode, etc.
@@ -647,9 +647,9 @@ gotoUnravel:
                             MessagesRichTextBox.Text = MessagesRichTextBox.Text & "spiceComponent(" & unravelPtr & ") Pin #" & pin & " to Net#" & CStr(netNode) & vbCrLf
                         End If
                     End If
-unravelGoto:
+unravelTest:
                     'Keep unravelling while connections remain on the current line
-                    If currentLine <> "" Then GoTo gotoUnravel
+                    If currentLine <> "" Then GoTo unravelNext
                 End If
             End If
         Loop Until currentLine = "EOF"
