@@ -200,7 +200,6 @@ Public Class Form1
 
         Dim nodeText As String
         Dim inFile As StreamReader
-        Dim lineOut As String
         Dim NodeForm As New NodeForm()
 
         NodeForm.NodeRichTextBox.Text = ""
@@ -224,7 +223,6 @@ Public Class Form1
 
         Dim netlistText As String
         Dim inFile As StreamReader
-        Dim lineOut As String
         Dim NodeForm As New NodeForm()
 
         NodeForm.NodeRichTextBox.Text = ""
@@ -304,9 +302,6 @@ Public Class Form1
         'This BR reads in the byteStream
         Dim br As BinaryReader = New BinaryReader(fs)
 
-        'Used for debugging only
-        Dim asciiString As String
-
         'initialize output pointer variable
         br.BaseStream.Seek(0, SeekOrigin.Begin)
 
@@ -318,7 +313,6 @@ Public Class Form1
             Try
                 'read the byte into an array
                 byteArray(byteCount) = br.ReadByte()
-                asciiString = Chr(byteArray(byteCount))
             Catch
                 'When exception is triggered as result of EOF then exit (nice how)
                 Exit While
@@ -430,7 +424,6 @@ Public Class Form1
             If currentLine = "EOF" Then Exit Do
 
             currentLine = bArrayReadline(byteArray, byteCount)
-            If currentLine = "EOF" Then Exit Do
             If currentLine = "EOF" Then Exit Do
             ' Chr(12) is a form feed, so page-break lines are skipped.
             If currentLine <> "" And currentLine <> Chr(12) Then
@@ -644,7 +637,7 @@ unravelNext:
 
                             'Connect net "netNode to spiceElement(unravelPtr)"
                             spiceComponent(unravelPtr).nodes(pin) = netNode
-                            MessagesRichTextBox.Text = MessagesRichTextBox.Text & "spiceComponent(" & unravelPtr & ") Pin #" & pin & " to Net#" & CStr(netNode) & vbCrLf
+                            MessagesRichTextBox.Text = MessagesRichTextBox.Text & "spiceComponent(" & unravelPtr & ") Pin #" & pin & " to Net#" & netNode & vbCrLf
                         End If
                     End If
 unravelTest:
@@ -670,7 +663,6 @@ unravelTest:
         '   .PARAMS   for globalized parameter statements that should appear before the .control block
 
         Dim currentLine As String
-        Dim substring As String
         Dim refDes As String
         Dim controlIndex As Integer
         Dim ptr As Integer
@@ -1197,7 +1189,7 @@ unravelTest:
                     spaceString = spaceString & " "
                 Next y
             End If
-            inString = nodeTrans(x) & spaceString & "     ---->     " & CStr(x)
+            inString = nodeTrans(x) & spaceString & "     ---->     " & x
             outFile.WriteLine(inString)
             x = x + 1
         Loop Until nodeTrans(x) = ""
